@@ -28,7 +28,7 @@ Public Class CheckManualEditingWorks_20200213
     Private ExistingMaxNumber As Integer = 0
 
     Public Function Execute(ByVal commandData As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
-        commandData = commandData
+        Me.CommandData = commandData
         doc = commandData.Application.ActiveUIDocument.Document
 
         Dim trans As Transaction = New Transaction(commandData.Application.ActiveUIDocument.Document, "Check Manual Editing Works")
