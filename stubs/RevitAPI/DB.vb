@@ -201,7 +201,7 @@ Namespace Global.Autodesk.Revit.DB
             Doc.CheckModifiable()
             If parentCategory.SubCategories.Contains(name) Then Throw New ArgumentException("The name """ & name & """ is already in use.")
             Dim SubCategory As New Category(Doc.NewId(), name)
-            SubCategory.ProjectionStyle = Doc.Add(New GraphicsStyle With {.Name = name, .GraphicsStyleCategory = SubCategory})
+            SubCategory.ProjectionStyle = Doc.Add(New GraphicsStyle With {.Name = name})
             parentCategory.SubCategories.Items.Add(SubCategory)
             Return SubCategory
         End Function
@@ -305,7 +305,6 @@ Namespace Global.Autodesk.Revit.DB
 
     Public Class GraphicsStyle
         Inherits Element
-        Public Property GraphicsStyleCategory As Category
     End Class
 
     Public Class View
@@ -526,16 +525,15 @@ Namespace Global.Autodesk.Revit.DB
     ''' </summary>
     Public Class Plane
         Public ReadOnly Property Origin As XYZ
-        Public ReadOnly Property Normal As XYZ
         Public ReadOnly Property XVec As XYZ
         Public ReadOnly Property YVec As XYZ
 
         Private Sub New(normal As XYZ, origin As XYZ)
-            Me.Normal = normal.Normalize()
+            Dim UnitNormal As XYZ = normal.Normalize()
             Me.Origin = origin
-            Dim Helper As XYZ = If(Math.Abs(Me.Normal.Z) < 0.9, New XYZ(0, 0, 1), New XYZ(1, 0, 0))
-            YVec = Me.Normal.CrossProduct(Helper).Normalize()
-            XVec = YVec.CrossProduct(Me.Normal)
+            Dim Helper As XYZ = If(Math.Abs(UnitNormal.Z) < 0.9, New XYZ(0, 0, 1), New XYZ(1, 0, 0))
+            YVec = UnitNormal.CrossProduct(Helper).Normalize()
+            XVec = YVec.CrossProduct(UnitNormal)
         End Sub
 
         Public Shared Function CreateByNormalAndOrigin(normal As XYZ, origin As XYZ) As Plane
@@ -550,11 +548,9 @@ Namespace Global.Autodesk.Revit.DB
         Inherits Curve
         Public ReadOnly Property Center As XYZ
         Public ReadOnly Property Radius As Double
-        Public ReadOnly Property XDirection As XYZ
-        Public ReadOnly Property YDirection As XYZ
 
         Public Shared Function Create(center As XYZ, radius As Double, startAngle As Double, endAngle As Double, xAxis As XYZ, yAxis As XYZ) As Arc
-            Return New Arc With {._Center = center, ._Radius = radius, ._XDirection = xAxis, ._YDirection = yAxis}
+            Return New Arc With {._Center = center, ._Radius = radius}
         End Function
     End Class
 
