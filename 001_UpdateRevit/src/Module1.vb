@@ -12,10 +12,11 @@ Module Module1
         ' Target is on the install drive.
         Dim username As String = CStr(FilePath.First) & ":\ProgramData\Autodesk\Revit\Addins\" & RevitVersion & "\MEW_Check.addin"
 
-        Dim writer As New System.IO.StreamWriter(username)
+        Dim writer As System.IO.StreamWriter = Nothing
         Dim line As System.String = ""
         Try
             Using sr As New System.IO.StreamReader(FilePath)
+                writer = New System.IO.StreamWriter(username)
                 line = sr.ReadLine
 
                 Do While line IsNot Nothing
@@ -31,6 +32,7 @@ Module Module1
             writer.Close()
             MsgBox("MEP Check Tool installed successfully")
         Catch ex As Exception
+            If writer IsNot Nothing Then writer.Close()
             MsgBox("File " & AddinName & " cannot be found, please reinstall RALNONO")
         End Try
 

@@ -11,9 +11,12 @@ Public Class InstallerTests
     Private Shared ReadOnly Target As String = Path.Combine(TargetFolder, "MEW_Check.addin")
 
     ' Starts UpdateRevit.exe in StartFolder, waits for its message box, then ends the process.
-    Private Shared Sub RunInstaller(StartFolder As String)
-        Directory.CreateDirectory(TargetFolder)
-        File.WriteAllText(Target, "left from an earlier install")
+    Private Shared Sub RunInstaller(StartFolder As String, Optional RevitInstalled As Boolean = True)
+        If Directory.Exists(TargetFolder) Then Directory.Delete(TargetFolder, True)
+        If RevitInstalled Then
+            Directory.CreateDirectory(TargetFolder)
+            File.WriteAllText(Target, "left from an earlier install")
+        End If
         Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "UpdateRevit.exe") & """")
         Info.WorkingDirectory = StartFolder
         Info.UseShellExecute = False
@@ -68,12 +71,20 @@ Public Class InstallerTests
     End Sub
 
     <Fact>
-    Public Sub StartedOutsideUpdateRevitPluginLeavesTheTargetEmpty()
+    Public Sub StartedOutsideUpdateRevitPluginKeepsTheInstalledManifest()
         Dim Root As String = NewLayout()
         Dim Elsewhere As String = Path.Combine(Root, "Elsewhere")
         Directory.CreateDirectory(Elsewhere)
         RunInstaller(Elsewhere)
 
-        Assert.Equal("", File.ReadAllText(Target))
+        Assert.Equal("left from an earlier install", File.ReadAllText(Target))
+    End Sub
+
+    <Fact>
+    Public Sub WithoutTheRevitAddinsFolderShowsItsMessageInsteadOfCrashing()
+        Dim Root As String = NewLayout()
+        RunInstaller(Path.Combine(Root, "UpdateRevitPlugin"), RevitInstalled:=False)
+
+        Assert.False(File.Exists(Target))
     End Sub
 End Class
