@@ -10,13 +10,13 @@ Module Module1
         FilePath = FilePath.Replace("UpdateRevitPlugin", "Addin\" & AddinName)
 
         ' Target is on the install drive.
-        Dim username As String = CStr(FilePath.First) & ":\ProgramData\Autodesk\Revit\Addins\" & RevitVersion & "\MEW_Check.addin"
+        Dim TargetPath As String = FilePath.First & ":\ProgramData\Autodesk\Revit\Addins\" & RevitVersion & "\" & AddinName
 
         Dim writer As System.IO.StreamWriter = Nothing
         Dim line As System.String = ""
         Try
             Using sr As New System.IO.StreamReader(FilePath)
-                writer = New System.IO.StreamWriter(username)
+                writer = New System.IO.StreamWriter(TargetPath)
                 line = sr.ReadLine
 
                 Do While line IsNot Nothing
