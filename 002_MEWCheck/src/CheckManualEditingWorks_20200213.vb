@@ -85,8 +85,8 @@ Public Class CheckManualEditingWorks_20200213
         ' "AEC_0001-Dimension_MEW_Highlight" and "AEC_0001-Image_MEW_Highlight", so every run
         ' reuses the same two line styles. If a style already exists it keeps its old colour; the
         ' colour picked now only applies when the style is first created.
-        Dim LLT = GetLineType(GetLineCategory, UniqueNameFxNo("-Dimension_MEW_Highlight"))
-        Dim ILT = GetLineType(GetLineCategory, UniqueNameFxNo("-Image_MEW_Highlight"))
+        Dim DimensionLineType = GetLineType(GetLineCategory, UniqueNameFxNo("-Dimension_MEW_Highlight"))
+        Dim ImageLineType = GetLineType(GetLineCategory, UniqueNameFxNo("-Image_MEW_Highlight"))
         Dim existing As New List(Of String)
 
         ' The bar is stepped once per collected element, including those skipped as schedules,
@@ -180,22 +180,22 @@ Public Class CheckManualEditingWorks_20200213
                                         ' millimetres at accuracy 1 are not. Degrees at 0.1 are
                                         ' flagged and degrees at 0.01 are not. Any other spec type
                                         ' with a custom format stays unflagged.
-                                        Dim ConWithAU As Boolean = DT.AlternateUnits > 0
+                                        Dim NonStandardType As Boolean = DT.AlternateUnits > 0
 
-                                        If Not ConWithAU Then
+                                        If Not NonStandardType Then
                                             Dim FO As FormatOptions = DT.GetUnitsFormatOptions
                                             If Not FO.UseDefault Then
                                                 If DT.GetSpecTypeId = Autodesk.Revit.DB.SpecTypeId.Length Then
                                                     If FO.GetUnitTypeId = UnitTypeId.Millimeters Then
                                                         If FO.Accuracy > 1 Then
-                                                            ConWithAU = True
+                                                            NonStandardType = True
                                                         End If
                                                     Else
-                                                        ConWithAU = True
+                                                        NonStandardType = True
                                                     End If
                                                 ElseIf DT.GetSpecTypeId = SpecTypeId.Angle Then
                                                     If FO.GetUnitTypeId = UnitTypeId.Degrees Then
-                                                        ConWithAU = FO.Accuracy > 0.01
+                                                        NonStandardType = FO.Accuracy > 0.01
                                                     End If
                                                 End If
                                             End If
@@ -209,7 +209,7 @@ Public Class CheckManualEditingWorks_20200213
                                         ' radius of 1.0.
                                         If DE2.NumberOfSegments > 0 Then
                                             For Each DS As DimensionSegment In DE2.Segments
-                                                If DS.ValueOverride IsNot Nothing Or ConWithAU Then
+                                                If DS.ValueOverride IsNot Nothing Or NonStandardType Then
                                                     Dim R As Double = DS.Value / 2
 
                                                     ' The plane's X and Y vectors lie in the view plane,
@@ -220,14 +220,15 @@ Public Class CheckManualEditingWorks_20200213
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
                                                     ' The highlight style is created only when the first
-                                                    ' circle needs it. It is passed ByRef so LLT keeps
-                                                    ' the new category for the rest of the scan. It must
-                                                    ' exist before LineStyle is set on the next line.
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    ' circle needs it. It is passed ByRef so
+                                                    ' DimensionLineType keeps the new category for the rest
+                                                    ' of the scan. It must exist before LineStyle is set on
+                                                    ' the next line.
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 End If
                                             Next
@@ -239,7 +240,7 @@ Public Class CheckManualEditingWorks_20200213
                                             ' raised to the minimum of 5. Slope dimensions, and
                                             ' values with no text, give 0, which means no circle
                                             ' and no count.
-                                            If ConWithAU Then
+                                            If NonStandardType Then
                                                 Dim R As Double = 0
                                                 If DE2.ValueOverride IsNot Nothing Then
                                                     R = DE2.ValueOverride.Length
@@ -264,11 +265,11 @@ Public Class CheckManualEditingWorks_20200213
                                                     Dim ArcDP As Arc = Arc.Create(DE2.TextPosition, R, 0, 2 * Math.PI, IP.XVec, IP.YVec)
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 ElseIf R = 0 Then
                                                 End If
@@ -286,11 +287,11 @@ Public Class CheckManualEditingWorks_20200213
                                                     Dim ArcDP As Arc = Arc.Create(DE2.TextPosition, R, 0, 2 * Math.PI, IP.XVec, IP.YVec)
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueNameFxNo("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 End If
                                             End If
@@ -322,12 +323,12 @@ Public Class CheckManualEditingWorks_20200213
                                     CADCount += 1
                                 ElseIf E2.Category.Id.IntegerValue = -2000560 Then
                                     'Rectangle
-                                    If ILT Is Nothing Then
+                                    If ImageLineType Is Nothing Then
                                         ' For this category, no override colour is applied.
                                         ' Instead the element's box in the view is outlined with
                                         ' detail lines in the image highlight style, which is
                                         ' created on first use.
-                                        CreateNewLineType(ILT, UniqueNameFxNo("-Image_MEW_Highlight"), OverrideColor(6))
+                                        CreateNewLineType(ImageLineType, UniqueNameFxNo("-Image_MEW_Highlight"), OverrideColor(6))
                                     End If
 
                                     ' The four corners all sit at the box's top Z. They are joined
@@ -346,19 +347,19 @@ Public Class CheckManualEditingWorks_20200213
                                     ' was drawn.
                                     If P1.DistanceTo(P2) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P1, P2))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P2.DistanceTo(P4) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P2, P4))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P4.DistanceTo(P3) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P4, P3))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P3.DistanceTo(P1) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P3, P1))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
 
                                     ImageCount += 1
@@ -392,7 +393,7 @@ Public Class CheckManualEditingWorks_20200213
         Dim xlApp As Microsoft.Office.Interop.Excel.Application = Nothing
         Dim Rowcount As Integer = 1
 
-        Dim LLT, ILT As Category
+        Dim DimensionLineType, ImageLineType As Category
         Dim existing As New List(Of String)
 
         ProgressBar1.Maximum = ViewSet.Size
@@ -461,22 +462,22 @@ Public Class CheckManualEditingWorks_20200213
                                     Dim DE2 As Dimension = CType(E2, Dimension)
                                     Dim DT As DimensionType = DE2.DimensionType
                                     If Not (DE2.Category.Id.IntegerValue = -2000264 Or DE2.Category.Id.IntegerValue = -2000263 Or DE2.Category.Id.IntegerValue = -2000265) Then
-                                        Dim ConWithAU As Boolean = DT.AlternateUnits > 0
+                                        Dim NonStandardType As Boolean = DT.AlternateUnits > 0
 
-                                        If Not ConWithAU Then 'check the Alternate unit exist or not
+                                        If Not NonStandardType Then 'check the Alternate unit exist or not
                                             Dim FO As FormatOptions = DT.GetUnitsFormatOptions
                                             If Not FO.UseDefault Then
                                                 If DT.GetSpecTypeId = Autodesk.Revit.DB.SpecTypeId.Length Then
                                                     If FO.GetUnitTypeId = UnitTypeId.Millimeters Then
                                                         If FO.Accuracy > 1 Then
-                                                            ConWithAU = True
+                                                            NonStandardType = True
                                                         End If
                                                     Else
-                                                        ConWithAU = True
+                                                        NonStandardType = True
                                                     End If
                                                 ElseIf DT.GetSpecTypeId = SpecTypeId.Angle Then
                                                     If FO.GetUnitTypeId = UnitTypeId.Degrees Then
-                                                        ConWithAU = FO.Accuracy > 0.01
+                                                        NonStandardType = FO.Accuracy > 0.01
                                                     End If
                                                 End If
                                             End If
@@ -484,23 +485,23 @@ Public Class CheckManualEditingWorks_20200213
 
                                         If DE2.NumberOfSegments > 0 Then
                                             For Each DS As DimensionSegment In DE2.Segments
-                                                If DS.ValueOverride IsNot Nothing Or ConWithAU Then
+                                                If DS.ValueOverride IsNot Nothing Or NonStandardType Then
                                                     Dim R As Double = DS.Value / 2
 
                                                     Dim IP As Plane = Plane.CreateByNormalAndOrigin(DE2.View.ViewDirection, DS.TextPosition)
                                                     Dim ArcDP As Arc = Arc.Create(DS.TextPosition, R, 0, 2 * Math.PI, IP.XVec, IP.YVec)
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 End If
                                             Next
                                         Else
-                                            If ConWithAU Then
+                                            If NonStandardType Then
                                                 Dim R As Double = 0
                                                 If DE2.ValueOverride IsNot Nothing Then
                                                     R = DE2.ValueOverride.Length
@@ -525,11 +526,11 @@ Public Class CheckManualEditingWorks_20200213
                                                     Dim ArcDP As Arc = Arc.Create(DE2.TextPosition, R, 0, 2 * Math.PI, IP.XVec, IP.YVec)
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 ElseIf R = 0 Then
                                                 End If
@@ -544,11 +545,11 @@ Public Class CheckManualEditingWorks_20200213
                                                     Dim ArcDP As Arc = Arc.Create(DE2.TextPosition, R, 0, 2 * Math.PI, IP.XVec, IP.YVec)
                                                     Dim NDP As DetailCurve = doc.Create.NewDetailCurve(DE2.View, ArcDP)
 
-                                                    If LLT Is Nothing Then
-                                                        CreateNewLineType(LLT, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
+                                                    If DimensionLineType Is Nothing Then
+                                                        CreateNewLineType(DimensionLineType, UniqueName("-Dimension_MEW_Highlight"), OverrideColor(1))
                                                     End If
 
-                                                    NDP.LineStyle = LLT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                                    NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
                                                 End If
                                             End If
@@ -576,8 +577,8 @@ Public Class CheckManualEditingWorks_20200213
                                     CADCount += 1
                                 ElseIf E2.Category.Id.IntegerValue = -2000560 Then
                                     'Rectangle
-                                    If ILT Is Nothing Then
-                                        CreateNewLineType(ILT, UniqueName("-Image_MEW_Highlight"), OverrideColor(6))
+                                    If ImageLineType Is Nothing Then
+                                        CreateNewLineType(ImageLineType, UniqueName("-Image_MEW_Highlight"), OverrideColor(6))
                                     End If
 
                                     Dim MaxEdge As XYZ = E2.BoundingBox(V).Max
@@ -590,19 +591,19 @@ Public Class CheckManualEditingWorks_20200213
 
                                     If P1.DistanceTo(P2) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P1, P2))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P2.DistanceTo(P4) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P2, P4))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P4.DistanceTo(P3) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P4, P3))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
                                     If P3.DistanceTo(P1) > 1 Then
                                         Dim newDC As DetailCurve = doc.Create.NewDetailCurve(V, Autodesk.Revit.DB.Line.CreateBound(P3, P1))
-                                        newDC.LineStyle = ILT.GetGraphicsStyle(GraphicsStyleType.Projection)
+                                        newDC.LineStyle = ImageLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                     End If
 
                                     ImageCount += 1
@@ -723,9 +724,9 @@ Public Class CheckManualEditingWorks_20200213
     ''' "1003", giving 1003. Names with a non-numeric part are ignored.
     ''' </summary>
     Public Sub ExistingMax()
-        Dim DIsting As List(Of String) = GetListOfLinestylesName(doc)
+        Dim LineStyleNames As List(Of String) = GetListOfLinestylesName(doc)
 
-        For Each s In DIsting
+        For Each s In LineStyleNames
             If s.StartsWith("AEC_") Then
                 Dim ValuePart1 As String = s.Split("-")(0)
                 If (ValuePart1.Length > 4) Then
@@ -841,21 +842,21 @@ Public Class CheckManualEditingWorks_20200213
         Dim ECFilledRegion As New ElementClassFilter(GetType(FilledRegion))
 
         Dim ECcad As New ElementCategoryFilter(BuiltInCategory.OST_IOSModelGroups)
-        Dim ECriilLines As New ElementCategoryFilter(BuiltInCategory.OST_Lines)
+        Dim ECLines As New ElementCategoryFilter(BuiltInCategory.OST_Lines)
 
         Dim ECfamilyInstance As New ElementClassFilter(GetType(FamilyInstance))
         Dim ECImportInstance As New ElementClassFilter(GetType(ImportInstance))
 
-        Dim subRegionCat As New ElementCategoryFilter(BuiltInCategory.OST_RasterImages)
+        Dim ECRasterImages As New ElementCategoryFilter(BuiltInCategory.OST_RasterImages)
 
         GEFList.Add(ECDimension)
         GEFList.Add(ECTextNote)
         GEFList.Add(ECFilledRegion)
         GEFList.Add(ECcad)
-        GEFList.Add(ECriilLines)
+        GEFList.Add(ECLines)
         GEFList.Add(ECfamilyInstance)
         GEFList.Add(ECImportInstance)
-        GEFList.Add(subRegionCat)
+        GEFList.Add(ECRasterImages)
 
         Dim EOF4 As New LogicalOrFilter(GEFList)
         Dim FPF As New ElementParameterFilter(ParameterFilterRuleFactory.CreateNotEqualsRule(New ElementId(CType(-2000280, BuiltInCategory)), New ElementId(CType(-2000280, BuiltInCategory))))
