@@ -87,7 +87,6 @@ Public Class CheckManualEditingWorks_20200213
         ' colour picked now only applies when the style is first created.
         Dim DimensionLineType = GetLineType(GetLineCategory, UniqueNameFxNo("-Dimension_MEW_Highlight"))
         Dim ImageLineType = GetLineType(GetLineCategory, UniqueNameFxNo("-Image_MEW_Highlight"))
-        Dim existing As New List(Of String)
 
         ' The bar is stepped once per collected element, including those skipped as schedules,
         ' templates or unresolved viewports, so it always reaches its maximum.
@@ -271,7 +270,6 @@ Public Class CheckManualEditingWorks_20200213
 
                                                     NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
-                                                ElseIf R = 0 Then
                                                 End If
 
                                             Else
@@ -321,7 +319,7 @@ Public Class CheckManualEditingWorks_20200213
                                     OverrideGraphicSettings.SetProjectionLineColor(OverrideColor(5))
                                     V.SetElementOverrides(E2.Id, OverrideGraphicSettings)
                                     CADCount += 1
-                                ElseIf E2.Category.Id.IntegerValue = -2000560 Then
+                                ElseIf E2.Category.Id.IntegerValue = BuiltInCategory.OST_RasterImages Then
                                     'Rectangle
                                     If ImageLineType Is Nothing Then
                                         ' For this category, no override colour is applied.
@@ -372,12 +370,11 @@ Public Class CheckManualEditingWorks_20200213
                             ' below the header.
                             If CurveCount + DimensionCount + TextNoteCount + FilledRegionCount + AnnotationSymbolCount + CADCount + ImageCount > 0 Then
                                 Rowcount += 1
-                                Dim i As Boolean = SendToExcel(xlApp, Rowcount, ViewUniqueName, V.ViewType.ToString, V.Name, CurveCount, DimensionCount, TextNoteCount, FilledRegionCount, AnnotationSymbolCount, CADCount, ImageCount)
                                 ' SendToExcel returns False only if Excel could not be started.
                                 ' The scan then stops: the remaining views are neither highlighted
                                 ' nor counted, while changes already made stay in the open
                                 ' transaction.
-                                If Not i Then
+                                If Not SendToExcel(xlApp, Rowcount, ViewUniqueName, V.ViewType.ToString, V.Name, CurveCount, DimensionCount, TextNoteCount, FilledRegionCount, AnnotationSymbolCount, CADCount, ImageCount) Then
                                     Exit Sub
                                 End If
                             End If
@@ -394,7 +391,6 @@ Public Class CheckManualEditingWorks_20200213
         Dim Rowcount As Integer = 1
 
         Dim DimensionLineType, ImageLineType As Category
-        Dim existing As New List(Of String)
 
         ProgressBar1.Maximum = ViewSet.Size
         ExistingMax()
@@ -532,7 +528,6 @@ Public Class CheckManualEditingWorks_20200213
 
                                                     NDP.LineStyle = DimensionLineType.GetGraphicsStyle(GraphicsStyleType.Projection)
                                                     DimensionCount += 1
-                                                ElseIf R = 0 Then
                                                 End If
 
                                             Else
@@ -575,7 +570,7 @@ Public Class CheckManualEditingWorks_20200213
                                     OverrideGraphicSettings.SetProjectionLineColor(OverrideColor(5))
                                     V.SetElementOverrides(E2.Id, OverrideGraphicSettings)
                                     CADCount += 1
-                                ElseIf E2.Category.Id.IntegerValue = -2000560 Then
+                                ElseIf E2.Category.Id.IntegerValue = BuiltInCategory.OST_RasterImages Then
                                     'Rectangle
                                     If ImageLineType Is Nothing Then
                                         CreateNewLineType(ImageLineType, UniqueName("-Image_MEW_Highlight"), OverrideColor(6))
@@ -613,8 +608,7 @@ Public Class CheckManualEditingWorks_20200213
 
                             If CurveCount + DimensionCount + TextNoteCount + FilledRegionCount + AnnotationSymbolCount + CADCount + ImageCount > 0 Then
                                 Rowcount += 1
-                                Dim i As Boolean = SendToExcel(xlApp, Rowcount, ViewUniqueName, V.ViewType.ToString, V.Name, CurveCount, DimensionCount, TextNoteCount, FilledRegionCount, AnnotationSymbolCount, CADCount, ImageCount)
-                                If Not i Then
+                                If Not SendToExcel(xlApp, Rowcount, ViewUniqueName, V.ViewType.ToString, V.Name, CurveCount, DimensionCount, TextNoteCount, FilledRegionCount, AnnotationSymbolCount, CADCount, ImageCount) Then
                                     Exit Sub
                                 End If
                             End If
@@ -657,10 +651,8 @@ Public Class CheckManualEditingWorks_20200213
     Private Function GetAllView(commandData As ExternalCommandData, doc As Document) As ElementSet
         Dim MyCollection As FilteredElementCollector = New FilteredElementCollector(doc)
         Dim ECView As New ElementClassFilter(GetType(Autodesk.Revit.DB.View))
-        Dim EF As ElementFilter
-        EF = ECView
 
-        MyCollection.WherePasses(EF).WhereElementIsNotElementType()
+        MyCollection.WherePasses(ECView).WhereElementIsNotElementType()
         Dim AllElementSet As New ElementSet
 
         If MyCollection.Count > 0 Then
@@ -811,10 +803,8 @@ Public Class CheckManualEditingWorks_20200213
     End Function
 
     Public Function oGetLinestylesID(doc As Document, ffr As FilledRegion, Name As String) As ElementId
-        Dim Linestylesids As New List(Of ElementId)
-
         ' finds the LineStyles that can be applied to our filled region
-        Linestylesids = FilledRegion.GetValidLineStyleIdsForFilledRegion(doc)
+        Dim Linestylesids As List(Of ElementId) = FilledRegion.GetValidLineStyleIdsForFilledRegion(doc)
 
         For Each ID As ElementId In Linestylesids
             Dim Element As Element = doc.GetElement(ID)
@@ -929,10 +919,8 @@ Public Class CheckManualEditingWorks_20200213
     ''' SendToExcel then uses as the active sheet.
     ''' </summary>
     Public Function LaunchExcel() As Microsoft.Office.Interop.Excel.Application
-        Dim xlBooks As Microsoft.Office.Interop.Excel.Workbooks
         Dim xlBook As Microsoft.Office.Interop.Excel.Workbook
         Dim xlApp As Microsoft.Office.Interop.Excel.Application
-        Dim xlSheets As Microsoft.Office.Interop.Excel.Sheets
         Dim xlSheet As Microsoft.Office.Interop.Excel.Worksheet
 
         xlApp = New Microsoft.Office.Interop.Excel.ApplicationClass
