@@ -24,10 +24,13 @@ Public Class InstallerTests
         Using Installer As Process = Process.Start(Info)
             Try
                 Dim Deadline As Date = Date.Now.AddSeconds(60)
-                Do Until MessageBoxShown() OrElse Installer.HasExited OrElse Date.Now > Deadline
+                ' Asked once a turn: a search can miss the box while another test's window closes.
+                Dim Shown As Boolean = False
+                Do Until Shown OrElse Installer.HasExited OrElse Date.Now > Deadline
                     Threading.Thread.Sleep(200)
+                    Shown = MessageBoxShown()
                 Loop
-                Assert.True(MessageBoxShown(), "the installer showed no message box")
+                Assert.True(Shown, "the installer showed no message box")
             Finally
                 If Not Installer.HasExited Then Installer.Kill()
                 Installer.WaitForExit()
