@@ -831,7 +831,7 @@ Public Class CheckManualEditingWorks_20200213
         Dim ECTextNote As New ElementClassFilter(GetType(TextNote))
         Dim ECFilledRegion As New ElementClassFilter(GetType(FilledRegion))
 
-        Dim ECcad As New ElementCategoryFilter(BuiltInCategory.OST_IOSModelGroups)
+        Dim ECModelGroups As New ElementCategoryFilter(BuiltInCategory.OST_IOSModelGroups)
         Dim ECLines As New ElementCategoryFilter(BuiltInCategory.OST_Lines)
 
         Dim ECfamilyInstance As New ElementClassFilter(GetType(FamilyInstance))
@@ -842,7 +842,7 @@ Public Class CheckManualEditingWorks_20200213
         GEFList.Add(ECDimension)
         GEFList.Add(ECTextNote)
         GEFList.Add(ECFilledRegion)
-        GEFList.Add(ECcad)
+        GEFList.Add(ECModelGroups)
         GEFList.Add(ECLines)
         GEFList.Add(ECfamilyInstance)
         GEFList.Add(ECImportInstance)
